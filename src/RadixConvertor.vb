@@ -1,0 +1,162 @@
+Imports System
+Imports System.Text
+Imports Microsoft.VisualBasic
+Public Class RadixConvertor 	'scope
+
+#Region "F0 Var Declarations" 	'section
+
+    Public Const RADIXCONVERTOR_DECIMAL As Integer = 10
+    Public Const RADIXCONVERTOR_BINARY As Integer = 2
+    Public Const RADIXCONVERTOR_OCTAL As Integer = 8
+    Public Const RADIXCONVERTOR_HEXADECIMAL As Integer = 16
+
+#End Region
+#Region "F00 Support Classes" 	'section
+
+    Public Class RadixConvertorConversionException 	'scope
+        Inherits ApplicationException
+        Public Sub New()
+        End Sub
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+#End Region
+#Region "F10 Private Variables" 	'section
+
+    Dim _Magnitude As Long
+    ''' <summary>
+    ''' The index is the digit value. The 36 symbols cover every radix up to 36.
+    ''' </summary>
+    Dim _Lookup() As Char = { _
+     "0", "1", "2", "3", _
+     "4", "5", "6", "7", _
+     "8", "9", "A", "B", _
+     "C", "D", "E", "F", _
+     "G", "H", "I", "J", _
+     "K", "L", "M", "N", _
+     "O", "P", "Q", "R", _
+     "S", "T", "U", "V", _
+     "W", "X", "Y", "Z"}
+
+#End Region
+#Region "M50 Methods" 	'section
+
+    Public Sub SetInput(ByVal value As String, _
+     ByVal radixFrom As Integer)
+        If radixFrom < 2 _
+         Or radixFrom > 36 Then
+            Throw New RadixConvertorConversionException _
+             ("Argument ""radixFrom"" is incorrect, must be " & _
+              "in the range 2 to 36 inclusive.")
+        End If
+        Dim total As Long = 0
+        Dim place As Long = 1
+        ' Surrounding whitespace is trimmed, then leading zeros and spaces. An all-zero input
+        ' becomes empty and gives Magnitude 0.
+        Dim trimmed As String = value.Trim().TrimStart( _
+         New Char() {"0"c, " "c}).ToUpper
+        Dim digitVal As Integer = 0
+        Try
+            ' Digits are read right to left, and place grows by radixFrom at each step. In base
+            ' 16, "1F" gives 15 * 1 + 1 * 16 = 31.
+            For x As Integer = trimmed.Length - 1 To 0 Step -1
+                digitVal = GetNumberFromChar(trimmed.Chars(x))
+                If digitVal >= radixFrom Then
+                    Throw New RadixConvertorConversionException _
+                     ("Argument ""value"" contains characters " & _
+                      "that are illegal for the specified " & _
+                      "value of radixFrom.  Characters in " & _
+                      "argument value must represent numbers " & _
+                      "that range from 0 to (radixFrom - 1).")
+                End If
+                total += digitVal * place
+                place *= radixFrom
+            Next
+            Magnitude = total
+        Catch ex As OverflowException
+            Throw New RadixConvertor.RadixConvertorConversionException _
+             ("SetInput(): Overflow error during conversion." & vbCrLf & _
+              "Permitted Magnitude range: 0 to " & Long.MaxValue.ToString _
+              & " (when written in decimal)")
+        End Try
+    End Sub
+
+    Private Function GetNumberFromChar(ByVal digit As Char) As Integer
+        Dim retVal As Integer
+        digit = Char.ToUpper(digit)
+        ' A character that is neither a digit nor a letter leaves retVal at 0.
+        If Char.IsDigit(digit) Then
+            retVal = Int32.Parse(digit)
+        ElseIf Char.IsLetter(digit) Then
+            ' pull number from letter in alphabet
+            ' A is 65, B is 66, etc., so A maps to 10
+            retVal = Asc(digit) - 55
+        End If
+        Return retVal
+    End Function
+
+    Public Function Convert(ByVal radixTo As Integer) As String
+        If radixTo < 2 _
+         Or radixTo > 36 Then
+            Throw New RadixConvertorConversionException _
+             ("Convert(): Argument radixTo is incorrect, must be in " & _
+              "the range 2 to 36 inclusive.")
+        End If
+        If _Magnitude = 0 Then
+            Return "0"
+        End If
+        Dim output As New System.Text.StringBuilder("")
+        Dim big, digitVal, shrinker As Long
+        shrinker = _Magnitude
+        ' This is the starting power: radix^floor(log n / log radix). Floating-point rounding can
+        ' put it one power off, so the two loops below correct it.
+        big = CLng(Math.Pow(CDbl(radixTo), _
+         Int(Math.Log(CDbl(shrinker)) / Math.Log(CDbl(radixTo)))))
+        Do While big > 1 AndAlso big > shrinker
+            big \= radixTo
+        Loop
+        ' The test compares against shrinker \ radixTo, so big * radixTo is never computed past
+        ' shrinker and cannot overflow.
+        Do While big <= shrinker \ radixTo
+            big *= radixTo
+        Loop
+        ' Each step emits the digit at the current power and removes it. For example, 31 in base
+        ' 16: 31 \ 16 = 1, remainder 15 gives "F", so the result is "1F".
+        Do
+            digitVal = (shrinker \ big)
+            output.Append(_Lookup(digitVal))
+            shrinker -= (digitVal * big)
+            big \= radixTo
+        Loop While big <> 0
+        Return output.ToString.ToUpper
+    End Function
+
+    Public Function Convert(ByVal value As String, _
+     ByVal radixFrom As Integer, ByVal radixTo As Integer) As String
+        SetInput(value, radixFrom)
+        Return Convert(radixTo)
+    End Function
+
+    Public Function Convert(ByVal magnit As Long, _
+     ByVal radixTo As Integer) As String
+        _Magnitude = magnit
+        Return Convert(radixTo)
+    End Function
+
+#End Region
+#Region "F20 Properties" 	'section
+
+    'property
+    Public Property Magnitude() As Long
+        Get
+            Return _Magnitude
+        End Get
+        Set(ByVal Value As Long)
+            _Magnitude = Value
+        End Set
+    End Property
+
+#End Region
+End Class
