@@ -59,8 +59,9 @@ Public Class RadixConvertor 	'scope
          New Char() {"0"c, " "c}).ToUpper
         Dim digitVal As Integer = 0
         Try
-            ' Digits are read right to left, and place grows by radixFrom at each step. In base
-            ' 16, "1F" gives 15 * 1 + 1 * 16 = 31.
+            ' Digits are read right to left, and place grows by radixFrom after each digit but the
+            ' leftmost, so it does not overflow past the last place. In base 16, "1F" gives
+            ' 15 * 1 + 1 * 16 = 31.
             For x As Integer = trimmed.Length - 1 To 0 Step -1
                 digitVal = GetNumberFromChar(trimmed.Chars(x))
                 If digitVal >= radixFrom Then
@@ -72,7 +73,7 @@ Public Class RadixConvertor 	'scope
                       "that range from 0 to (radixFrom - 1).")
                 End If
                 total += digitVal * place
-                place *= radixFrom
+                If x > 0 Then place *= radixFrom
             Next
             Magnitude = total
         Catch ex As OverflowException
@@ -110,15 +111,11 @@ Public Class RadixConvertor 	'scope
         Dim output As New System.Text.StringBuilder("")
         Dim big, digitVal, shrinker As Long
         shrinker = _Magnitude
-        ' This is the starting power: radix^floor(log n / log radix). Floating-point rounding can
-        ' put it one power off, so the two loops below correct it.
-        big = CLng(Math.Pow(CDbl(radixTo), _
-         Int(Math.Log(CDbl(shrinker)) / Math.Log(CDbl(radixTo)))))
-        Do While big > 1 AndAlso big > shrinker
-            big \= radixTo
-        Loop
-        ' The test compares against shrinker \ radixTo, so big * radixTo is never computed past
-        ' shrinker and cannot overflow.
+        ' The starting power, the highest power of radixTo not above n, is built from 1 in Long:
+        ' Math.Pow rounds powers above 2^53 and can round past Long.MaxValue. The test compares
+        ' against shrinker \ radixTo, so big * radixTo is never computed past shrinker and cannot
+        ' overflow.
+        big = 1
         Do While big <= shrinker \ radixTo
             big *= radixTo
         Loop
