@@ -211,6 +211,7 @@ Public Class Clox0r
             _FollowingSystemTime = timer
 
             If _FollowingSystemTime Then
+                If Not IsNothing(_InternalTimer) Then _InternalTimer.Dispose()
                 _InternalTimer = New Timer
                 _InternalTimer.Interval = _CheckInterval
                 _InternalTimer.Start()

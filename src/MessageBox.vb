@@ -105,10 +105,11 @@ Public Class MessageBox
         RudeMessage = strText
         Caption = strCaption
         _rBtn = rBtn
+        ' The button handlers set this. If the dialog is closed without a button, it stays
+        ' RMB_Cancel.
+        ButtonClicked = RMBReturnValue.RMB_Cancel
         CreateMessageBox()
 
-        ' This is set by the button handlers. If the dialog is closed without a button, it keeps
-        ' the value from the previous call.
         Return ButtonClicked
     End Function
 
@@ -125,6 +126,8 @@ Public Class MessageBox
         ' The text is measured inside a 260-pixel width with centred alignment, so long messages
         ' wrap and grow in height instead of width.
         Dim mySize As SizeF = g.MeasureString(strText, _lbl.Font, 260, strFormat)
+        strFormat.Dispose()
+        g.Dispose()
 
         intHeight = mySize.Height
         ' Adds 30 pixels of horizontal room. A measured 200 x 26 gives a label of 230 x 26.
@@ -140,10 +143,10 @@ Public Class MessageBox
         ' With no caller caption, the title is an upper-cased noun. Otherwise an even draw picks a
         ' fixed caption and an odd draw decorates the caller's caption.
         If Caption <> "" Then
+            InitializeRudeCaptions()
             Dim myRand As New MyRandom
-            Dim sngVal As Short = CShort(Ceiling(myRand.Next(0, _intRudeCaptionsUBound)))
+            Dim sngVal As Short = CShort(Ceiling(myRand.Next(0, _intRudeCaptionsUBound + 1)))
             If sngVal Mod 2 = 0 Then
-                InitializeRudeCaptions()
                 Return RudeCaptionStrings(sngVal).ToUpper()
             Else
                 Return Caption & ", you " & GetRudeNoun()
@@ -161,8 +164,11 @@ Public Class MessageBox
         Dim resStream As Stream = _asm.GetManifestResourceStream(_namespaceName + "." + _filename)
 
         If Not resStream Is Nothing Then
-            bm = New Bitmap(resStream)
-            ' The Bitmap is built before the stream is closed.
+            ' A Bitmap read from a stream needs the stream for its whole life, so a copy is kept
+            ' and the stream is closed.
+            Using streamBitmap As New Bitmap(resStream)
+                bm = New Bitmap(streamBitmap)
+            End Using
             resStream.Close()
         End If
         Return bm
@@ -198,14 +204,14 @@ Public Class MessageBox
     Private Shared Function GetRudeAdjective() As String
         InitializeRudeAdjectiveStrings()
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeAdjectiveStringsUBound)))
+        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeAdjectiveStringsUBound + 1)))
         Return RudeAdjectiveStrings(sngVal)
     End Function
 
     Private Shared Function GetRudeNoun() As String
         InitializeRudeNounStrings()
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeNounStringsUBound)))
+        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeNounStringsUBound + 1)))
         Return RudeNounStrings(sngVal)
     End Function
 
@@ -213,7 +219,7 @@ Public Class MessageBox
         InitializeTitleStrings()
 
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intTitleStringsUBound)))
+        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intTitleStringsUBound + 1)))
         Return TitleStrings(sngVal)
     End Function
 #End Region
@@ -263,7 +269,9 @@ Public Class MessageBox
         With (_pic)
             .Location = New Point(24, 16)
             .Size = New Size(100, 100)
+            Dim oldImage As Image = .Image
             .Image = GetRudeImage()
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End With
 
         With (_msgBox)
@@ -289,8 +297,8 @@ Public Class MessageBox
             _lbl.SendToBack()
             .StartPosition = FormStartPosition.CenterScreen
 
-            ' ShowDialog returns only after a click handler calls Close, so ButtonClicked is set
-            ' before Show reads it.
+            ' ShowDialog returns only after a click handler or the close box closes the form, so a
+            ' clicked button has set ButtonClicked before Show reads it.
             .ShowDialog(Nothing)
         End With
 

@@ -85,9 +85,10 @@ Public Class RadixConvertor 	'scope
     End Sub
 
     Private Function GetNumberFromChar(ByVal digit As Char) As Integer
-        Dim retVal As Integer
+        Dim retVal As Integer = _Lookup.Length
         digit = Char.ToUpper(digit)
-        ' A character that is neither a digit nor a letter leaves retVal at 0.
+        ' A character that is neither a digit nor a letter keeps a value that no radix allows, so
+        ' SetInput rejects it as illegal.
         If Char.IsDigit(digit) Then
             retVal = Int32.Parse(digit)
         ElseIf Char.IsLetter(digit) Then
@@ -104,6 +105,11 @@ Public Class RadixConvertor 	'scope
             Throw New RadixConvertorConversionException _
              ("Convert(): Argument radixTo is incorrect, must be in " & _
               "the range 2 to 36 inclusive.")
+        End If
+        If _Magnitude < 0 Then
+            Throw New RadixConvertorConversionException _
+             ("Convert(): Magnitude is negative, must be in the range 0 to " & _
+              Long.MaxValue.ToString & ".")
         End If
         If _Magnitude = 0 Then
             Return "0"
