@@ -7,7 +7,7 @@ Imports Microsoft.VisualBasic
 
 Public Class MessageBox
 
-#Region "M00 Var Declarations"
+#Region "Var Declarations"
     ''' <summary>
     ''' Every instance draws from one shared Random. Instances created back to back would otherwise
     ''' be seeded from the same clock value and repeat their numbers.
@@ -52,7 +52,7 @@ Public Class MessageBox
     Private Shared _intDefaultHeight As Integer = 150
 #End Region
 
-#Region "F20 Properties"
+#Region "Properties"
     Private Shared Property ButtonClicked() As RMBReturnValue
         Get
             Return _rmbRet
@@ -91,7 +91,7 @@ Public Class MessageBox
     End Property
 #End Region
 
-#Region "M30 Methods"
+#Region "Methods"
 
     ''' <summary>
     ''' Shows one dialog and blocks until it closes. The form, controls and result are shared, so
@@ -224,7 +224,7 @@ Public Class MessageBox
     End Function
 #End Region
 
-#Region "M70 Private Helpers"
+#Region "Private Helpers"
     ''' <summary>
     ''' The label must be sized first, because both buttons and the form height are placed from its
     ''' bottom edge.

@@ -1,9 +1,9 @@
 Imports System
 Imports System.Text
 Imports Microsoft.VisualBasic
-Public Class RadixConvertor 	'scope
+Public Class RadixConvertor
 
-#Region "F0 Var Declarations" 	'section
+#Region "Var Declarations"
 
     Public Const RADIXCONVERTOR_DECIMAL As Integer = 10
     Public Const RADIXCONVERTOR_BINARY As Integer = 2
@@ -11,9 +11,9 @@ Public Class RadixConvertor 	'scope
     Public Const RADIXCONVERTOR_HEXADECIMAL As Integer = 16
 
 #End Region
-#Region "F00 Support Classes" 	'section
+#Region "Support Classes"
 
-    Public Class RadixConvertorConversionException 	'scope
+    Public Class RadixConvertorConversionException
         Inherits ApplicationException
         Public Sub New()
         End Sub
@@ -23,7 +23,7 @@ Public Class RadixConvertor 	'scope
     End Class
 
 #End Region
-#Region "F10 Private Variables" 	'section
+#Region "Private Variables"
 
     Dim _Magnitude As Long
     ''' <summary>
@@ -41,7 +41,7 @@ Public Class RadixConvertor 	'scope
      "W", "X", "Y", "Z"}
 
 #End Region
-#Region "M50 Methods" 	'section
+#Region "Methods"
 
     Public Sub SetInput(ByVal value As String, _
      ByVal radixFrom As Integer)
@@ -149,9 +149,8 @@ Public Class RadixConvertor 	'scope
     End Function
 
 #End Region
-#Region "F20 Properties" 	'section
+#Region "Properties"
 
-    'property
     Public Property Magnitude() As Long
         Get
             Return _Magnitude

@@ -8,7 +8,7 @@ Namespace MeaningOfLife
 ''' A question is valid when it contains "answer", "life", "universe" and "everything" anywhere, in
 ''' any case, or contains "meaning of life".
 ''' </summary>
-Public Class DeepThoughtQuestion 'scope
+Public Class DeepThoughtQuestion
     Private _strQ As String
 
     Public Sub New(ByVal strQuestion As String)
