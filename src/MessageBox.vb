@@ -116,9 +116,8 @@ Public Class MessageBox
     Private Shared Function GetLabelSize(ByVal strText As String) As Size
         Dim g As Graphics = _lbl.CreateGraphics()
         Dim strFormat As New StringFormat()
-        Dim intHeight As Single
-        Dim intWidth As Single
-        Dim sizeCalc As New Size()
+        Dim sngHeight As Single
+        Dim sngWidth As Single
 
         strFormat.Alignment = StringAlignment.Center
         strFormat.LineAlignment = StringAlignment.Center
@@ -129,14 +128,11 @@ Public Class MessageBox
         strFormat.Dispose()
         g.Dispose()
 
-        intHeight = mySize.Height
+        sngHeight = mySize.Height
         ' Adds 30 pixels of horizontal room. A measured 200 x 26 gives a label of 230 x 26.
-        intWidth = mySize.Width + 30
+        sngWidth = mySize.Width + 30
 
-        Dim msgSize As New Size(CInt(intWidth), CInt(intHeight))
-
-        sizeCalc = msgSize
-        Return sizeCalc
+        Return New Size(CInt(sngWidth), CInt(sngHeight))
     End Function
 
     Private Shared Function GetRudeCaption() As String
@@ -145,9 +141,9 @@ Public Class MessageBox
         If Caption <> "" Then
             InitializeRudeCaptions()
             Dim myRand As New MyRandom
-            Dim sngVal As Short = CShort(Ceiling(myRand.Next(0, _intRudeCaptionsUBound + 1)))
-            If sngVal Mod 2 = 0 Then
-                Return RudeCaptionStrings(sngVal).ToUpper()
+            Dim index As Integer = myRand.Next(0, _intRudeCaptionsUBound + 1)
+            If index Mod 2 = 0 Then
+                Return RudeCaptionStrings(index).ToUpper()
             Else
                 Return Caption & ", you " & GetRudeNoun()
             End If
@@ -176,9 +172,8 @@ Public Class MessageBox
 
     Private Shared Function GetRandomPicName() As String
         InitializeRudeImageStrings()
-        Dim index As Short
         Dim myRand As New MyRandom
-        index = CShort(myRand.Next(0, _intRudeImageStringsUBound + 1))
+        Dim index As Integer = myRand.Next(0, _intRudeImageStringsUBound + 1)
         Return RudeImageStrings(index)
     End Function
 
@@ -188,12 +183,12 @@ Public Class MessageBox
     ''' </summary>
     Private Shared Function GetRudeMessage() As String
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Ceiling(myRand.Next(0, 11)))
-        If sngVal Mod 2 = 0 Then
+        Dim index As Integer = myRand.Next(0, 11)
+        If index Mod 2 = 0 Then
             ' The list is rebuilt on every call, so the entry with the time shows the current
             ' time.
-            InitializeRudeAnswerStrings()
-            Return RudeMessageStrings(sngVal)
+            InitializeRudeMessageStrings()
+            Return RudeMessageStrings(index)
         Else
             Return RudeMessage & ", " & GetTitle().ToUpper() & " " & _
                     GetRudeAdjective().ToUpper() & " " & _
@@ -204,23 +199,23 @@ Public Class MessageBox
     Private Shared Function GetRudeAdjective() As String
         InitializeRudeAdjectiveStrings()
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeAdjectiveStringsUBound + 1)))
-        Return RudeAdjectiveStrings(sngVal)
+        Dim index As Integer = myRand.Next(0, _intRudeAdjectiveStringsUBound + 1)
+        Return RudeAdjectiveStrings(index)
     End Function
 
     Private Shared Function GetRudeNoun() As String
         InitializeRudeNounStrings()
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intRudeNounStringsUBound + 1)))
-        Return RudeNounStrings(sngVal)
+        Dim index As Integer = myRand.Next(0, _intRudeNounStringsUBound + 1)
+        Return RudeNounStrings(index)
     End Function
 
     Private Shared Function GetTitle() As String
         InitializeTitleStrings()
 
         Dim myRand As New MyRandom
-        Dim sngVal As Short = CShort(Floor(myRand.Next(0, _intTitleStringsUBound + 1)))
-        Return TitleStrings(sngVal)
+        Dim index As Integer = myRand.Next(0, _intTitleStringsUBound + 1)
+        Return TitleStrings(index)
     End Function
 #End Region
 
@@ -334,7 +329,7 @@ Public Class MessageBox
         RudeImageStrings(12) = "idiot2.jpg"
     End Sub
 
-    Private Shared Sub InitializeRudeAnswerStrings()
+    Private Shared Sub InitializeRudeMessageStrings()
         _intRudeMessageStringsUBound = 21
         ReDim RudeMessageStrings(_intRudeMessageStringsUBound)
 
@@ -349,7 +344,7 @@ Public Class MessageBox
         RudeMessageStrings(8) = "Huh?  Where the hell did my text go?"
         RudeMessageStrings(9) = "Your mom's so stupid, she stole free bread."
         RudeMessageStrings(10) = "You look familiar... have I seen you in the zoo before?"
-        RudeMessageStrings(11) = "Whatever you had to say wasn't worth it at all, so here's the time: " & Now.ToShortTimeString.ToString
+        RudeMessageStrings(11) = "Whatever you had to say wasn't worth it at all, so here's the time: " & Now.ToShortTimeString
         RudeMessageStrings(12) = "You do the work of three men... Larry, Curly and Moe."
         RudeMessageStrings(13) = "Yo momma's so ugly that if ugly were bricks she'd have her own projects."
         RudeMessageStrings(14) = "Yo momma's so ugly she made an onion cry."
