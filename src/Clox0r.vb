@@ -65,7 +65,7 @@ Public Class Clox0r
 
             Dim time_adjustment As Double
             ' TimeSpan ticks are 100 ns, so dividing by 10,000,000 gives seconds.
-            time_adjustment = SIX_HOUR_ADJUST + _Speed * (ticks / 10000000.0)
+            time_adjustment = SIX_HOUR_ADJUST + _Speed * (ticks / TimeSpan.TicksPerSecond)
 
             For vertex As Integer = 0 To outline_length
                 Dim length As Single = _Outline(vertex).Y * _Length * radius
@@ -87,7 +87,7 @@ Public Class Clox0r
     Private _CheckInterval As Integer = 100
     Private _ShowSeconds As Boolean = True
     Private _Reflected As Boolean = False
-    Private _Hands(2) As Hand
+    Private _Hands(HAND_INDEX_SECOND) As Hand
     Private WithEvents _InternalTimer As Timer
 
     Public Sub New(ByVal position As Point, ByVal radius As Integer, Optional ByVal showSeconds As Boolean = True)
@@ -118,7 +118,7 @@ Public Class Clox0r
         Else
             ' Without a second hand, the array shrinks to two entries, so Draw and SetHandColors
             ' only touch the hour and minute hands.
-            ReDim Preserve _Hands(1)
+            ReDim Preserve _Hands(HAND_INDEX_MINUTE)
         End If
 
         SetHandColors(HAND_BRUSH_HOUR, HAND_BRUSH_MINUTE, HAND_BRUSH_SECOND)
@@ -207,8 +207,8 @@ Public Class Clox0r
         Get
             Return _FollowingSystemTime
         End Get
-        Set(timer As Boolean)
-            _FollowingSystemTime = timer
+        Set(value As Boolean)
+            _FollowingSystemTime = value
 
             If _FollowingSystemTime Then
                 If Not IsNothing(_InternalTimer) Then _InternalTimer.Dispose()
@@ -239,7 +239,7 @@ Public Class Clox0r
         ' The update fires only when the seconds part changes, not on every tick.
         If newSpan.Seconds <> _Time.Seconds Then
             ' Integer division drops the fraction of a second; 10:15:30.7 becomes 36930 seconds.
-            _Time = TimeSpan.FromSeconds(newSpan.Ticks \ 10000000)
+            _Time = TimeSpan.FromSeconds(newSpan.Ticks \ TimeSpan.TicksPerSecond)
             RaiseEvent UpdateAvailable()
         End If
     End Sub
