@@ -142,9 +142,9 @@ Public Class RadixConvertor
         Return Convert(radixTo)
     End Function
 
-    Public Function Convert(ByVal magnit As Long, _
+    Public Function Convert(ByVal magnitude As Long, _
      ByVal radixTo As Integer) As String
-        _Magnitude = magnit
+        _Magnitude = magnitude
         Return Convert(radixTo)
     End Function
 
